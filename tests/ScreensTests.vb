@@ -16,7 +16,7 @@ Public Class ScreensTests
 
     <Fact>
     Public Sub ClosingTheMainWindowEndsTheProgramWithItsScreens()
-        Dim texts As List(Of String) = Answer(DialogResult.Yes)
+        Answer(DialogResult.Yes)
         Dim closer As New Timer With {.Interval = 300}
         AddHandler closer.Tick,
             Sub()
@@ -45,7 +45,7 @@ Public Class ScreensTests
         Assert.NotEqual(shown, setup.Uhrzeit.Text)
 
         ' All nine checked: all cleared. One unchecked: all checked again.
-        Dim nine() As CheckBox = {setup.CBDUE, setup.CBDatum, setup.CBUhrzeit, setup.CBUntereSchwelle, setup.CBObereSchwelle, setup.CBBlinkmodus, setup.CBNegRichtung, setup.CBAlleDSloeschen, setup.CBHelligkeit}
+        Dim nine() As CheckBox = Steps(setup)
         setup.Alle_ein_aus.PerformClick()
         Assert.All(nine, Sub(box) Assert.False(box.Checked))
         setup.CBDatum.Checked = False

@@ -58,9 +58,14 @@ Module Ui
         Return texts
     End Function
 
+    ''' <summary>The nine step boxes of Setup that "All on/off" switches.</summary>
+    Function Steps(ByVal setup As BTSetup) As CheckBox()
+        Return {setup.CBDUE, setup.CBDatum, setup.CBUhrzeit, setup.CBUntereSchwelle, setup.CBObereSchwelle, setup.CBBlinkmodus, setup.CBNegRichtung, setup.CBAlleDSloeschen, setup.CBHelligkeit}
+    End Function
+
     ''' <summary>Leaves only the given step boxes of Setup checked ("Read number" always is).</summary>
     Sub Only(ByVal setup As BTSetup, ByVal ParamArray boxes() As CheckBox)
-        For Each box As CheckBox In {setup.CBDUE, setup.CBDatum, setup.CBUhrzeit, setup.CBUntereSchwelle, setup.CBObereSchwelle, setup.CBBlinkmodus, setup.CBNegRichtung, setup.CBAlleDSloeschen, setup.CBHelligkeit}
+        For Each box As CheckBox In Steps(setup)
             box.Checked = boxes.Contains(box)
         Next
     End Sub
