@@ -187,6 +187,7 @@ Partial Class BTInformation
         Me.SHlbl.Location = New System.Drawing.Point(8, 224)
         Me.SHlbl.Size = New System.Drawing.Size(176, 16)
         Me.SHlbl.Text = "LED brightness adjusted"
+        Me.SHlbl.Visible = False
         '
         'SHOK
         '

@@ -10,7 +10,7 @@ Public Class Mainform
     Private Shared Function CreateFile(ByVal lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByVal lpSecurityAttributes As Integer, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As Integer) As Integer
     End Function
     <System.Runtime.InteropServices.DllImport("coredll.dll")> _
-    Private Shared Function ReadFile(ByVal hFile As Integer, ByVal Buffer() As Byte, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByRef lpOverlapped As Integer) As Integer
+    Private Shared Function ReadFile(ByVal hFile As Integer, ByVal Buffer() As Byte, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByVal lpOverlapped As Integer) As Integer
     End Function
     <System.Runtime.InteropServices.DllImport("coredll.dll")> _
     Private Shared Function WriteFile(ByVal hFile As Integer, ByVal Buffer() As Byte, ByVal nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, ByVal lpOverlapped As Integer) As Boolean
@@ -104,7 +104,7 @@ Public Class Mainform
             While letzte < 6 And (anzdundt + 2) > twait
                 retVal = ReadFile(outfileHandler, ausgabe, ausgabe.Length, anz, 0)
                 If anz > 0 Then letzte = letzte + anz
-                twait = Second(Now)
+                twait = anzdundt + (Second(Now) - anzdundt + 60) Mod 60
             End While
             Application.DoEvents()
             System.Threading.Thread.Sleep(200)
@@ -128,7 +128,7 @@ Public Class Mainform
                             letzte = letzte + 1
                         Next
                     End If
-                    twait = Second(Now)
+                    twait = anzdundt + (Second(Now) - anzdundt + 60) Mod 60
                 End While
                 ' A timeout ends the run even if some bytes arrived. The number received is shown
                 ' in the message.
@@ -220,7 +220,7 @@ Public Class Mainform
                         ' counts from the last received chunk, not from the start of the download.
                         anzdundt = Second(Now)
                     End If
-                    twait = Second(Now)
+                    twait = anzdundt + (Second(Now) - anzdundt + 60) Mod 60
                 End While
                 ' The file is closed before the timeout check, so an interrupted download still
                 ' leaves the bytes received so far on disk.
@@ -274,7 +274,7 @@ Public Class Mainform
                             letzte = letzte + 1
                         Next
                     End If
-                    twait = Second(Now)
+                    twait = anzdundt + (Second(Now) - anzdundt + 60) Mod 60
                 End While
                 If (anzdundt + 2) <= twait Then
                     player.Play("\windows\Infend.wav")
@@ -338,7 +338,7 @@ Public Class Mainform
                             letzte = letzte + 1
                         Next
                     End If
-                    twait = Second(Now)
+                    twait = anzdundt + (Second(Now) - anzdundt + 60) Mod 60
                 End While
                 If (anzdundt + 2) <= twait Then
                     player.Play("\windows\Infend.wav")
@@ -403,7 +403,7 @@ Public Class Mainform
                             letzte = letzte + 1
                         Next
                     End If
-                    twait = Second(Now)
+                    twait = anzdundt + (Second(Now) - anzdundt + 60) Mod 60
                 End While
                 If (anzdundt + 2) <= twait Then
                     player.Play("\windows\Infend.wav")
@@ -469,7 +469,7 @@ Public Class Mainform
                             letzte = letzte + 1
                         Next
                     End If
-                    twait = Second(Now)
+                    twait = anzdundt + (Second(Now) - anzdundt + 60) Mod 60
                 End While
                 If (anzdundt + 2) <= twait Then
                     player.Play("\windows\Infend.wav")
@@ -527,7 +527,7 @@ Public Class Mainform
                             letzte = letzte + 1
                         Next
                     End If
-                    twait = Second(Now)
+                    twait = anzdundt + (Second(Now) - anzdundt + 60) Mod 60
                 End While
                 If (anzdundt + 2) <= twait Then
                     player.Play("\windows\Infend.wav")
@@ -587,7 +587,7 @@ Public Class Mainform
                             letzte = letzte + 1
                         Next
                     End If
-                    twait = Second(Now)
+                    twait = anzdundt + (Second(Now) - anzdundt + 60) Mod 60
                 End While
                 If (anzdundt + 2) <= twait Then
                     player.Play("\windows\Infend.wav")
@@ -643,7 +643,7 @@ Public Class Mainform
                             letzte = letzte + 1
                         Next
                     End If
-                    twait = Second(Now)
+                    twait = anzdundt + (Second(Now) - anzdundt + 60) Mod 60
                 End While
                 If (anzdundt + 2) <= twait Then
                     player.Play("\windows\Infend.wav")
@@ -708,7 +708,7 @@ Public Class Mainform
                             letzte = letzte + 1
                         Next
                     End If
-                    twait = Second(Now)
+                    twait = anzdundt + (Second(Now) - anzdundt + 60) Mod 60
                 End While
                 If (anzdundt + 2) <= twait Then
                     player.Play("\windows\Infend.wav")
@@ -785,12 +785,12 @@ Public Class Mainform
     ' sound from here
     Class Helpers
         ''' <summary>
-        ''' Binds to PlaySound in coredll.dll with ANSI characters and SetLastError.
+        ''' Binds to PlaySound in coredll.dll with wide characters and SetLastError.
         ''' </summary>
         <System.Runtime.InteropServices.DllImport("coredll.dll", _
-        EntryPoint:="PlaySound", CharSet:=System.Runtime.InteropServices.CharSet.Ansi, _
+        EntryPoint:="PlaySound", CharSet:=System.Runtime.InteropServices.CharSet.Unicode, _
         SetLastError:=True, ExactSpelling:=True)> _
-        Public Shared Function PlaySound(ByVal szSound() As Char, ByVal hMod As IntPtr, ByVal flags As Helpers.PlaySoundFlags) As Integer
+        Public Shared Function PlaySound(ByVal szSound As String, ByVal hMod As IntPtr, ByVal flags As Helpers.PlaySoundFlags) As Integer
         End Function
         <System.FlagsAttribute()> _
         Public Enum PlaySoundFlags As Integer

@@ -34,7 +34,7 @@ int CreateFile(const char *name, int access, int share, int security, int dispos
 }
 
 /* Returns what arrives within about 100 ms, or 0 bytes, as a port with read time-outs. */
-int ReadFile(int handle, unsigned char *buffer, int size, int *count, int *overlapped)
+int ReadFile(int handle, unsigned char *buffer, int size, int *count, int overlapped)
 {
     struct pollfd p = { handle, POLLIN, 0 };
     int n = 0;
@@ -62,7 +62,7 @@ int CloseHandle(int handle)
 }
 
 /* There is no sound device here: nothing is played. */
-int PlaySound(const char *sound, void *module, int flags)
+int PlaySound(const unsigned short *sound, void *module, int flags)
 {
     return 1;
 }

@@ -116,14 +116,20 @@ Public Class SendTests
         form.Button_send.PerformClick()
         Assert.Equal({"COM-Port cannot be opened!"}, texts)
 
-        ' The reply loops end at Second(Now) + 2, which never comes from second 58 on.
-        While Second(Now) >= 55
-            Pump(200)
+        ' From second 58 the two seconds of a reply loop run into the next minute. Were the loop
+        ' to wait on, the bytes that the port gets after 8 seconds would end it.
+        Dim port As String = Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("COM8", port)
+        While Second(Now) <> 58
+            Pump(100)
         End While
-        Environment.SetEnvironmentVariable("COM8", "/dev/null")
-        form.Button_send.PerformClick()
+        Using release As New Threading.Timer(Sub(state) File.AppendAllText(port, "reply!"), Nothing, 8000, Threading.Timeout.Infinite)
+            form.Button_send.PerformClick()
+        End Using
+        Assert.Equal("na", File.ReadAllText(port))
         Assert.Equal({"COM-Port cannot be opened!", "No reaction from Radar-device (0)!"}, texts)
         Assert.False(form.BTInformation.OKButton.Visible)
+        File.Delete(port)
         Finish(form)
     End Sub
 End Class
