@@ -91,19 +91,19 @@ Partial Public Class BTSetup
     ''' Handled on Click, and all three states are set explicitly so that exactly one brightness
     ''' option stays selected.
     ''' </summary>
-    Private Sub SHauto_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SHauto.Click
+    Private Sub SHauto_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SHauto.Click
         SHauto.Checked = True
         SH100.Checked = False
         SH75.Checked = False
     End Sub
 
-    Private Sub SH100_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SH100.Click
+    Private Sub SH100_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SH100.Click
         SHauto.Checked = False
         SH100.Checked = True
         SH75.Checked = False
     End Sub
 
-    Private Sub SH75_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SH75.Click
+    Private Sub SH75_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SH75.Click
         SHauto.Checked = False
         SH100.Checked = False
         SH75.Checked = True

@@ -61,7 +61,7 @@ Public Class Mainform
         'Wenn das Holen des Handles des COM-Ports schief gegangen ist, Fehlermeldung
         'anzeigen und die Subroutine verlassen
         If outfileHandler = -1 Then
-            MsgBox("COM-Port cannot be opened!", 16, "COM" & pn & ":")
+            MsgBox("COM-Port cannot be opened!", MsgBoxStyle.Critical, "COM" & pn & ":")
             running = 0
             Exit Sub
         End If
@@ -91,7 +91,7 @@ Public Class Mainform
             ' command is sent.
             If anz < sendArray.Length Then
                 CloseHandle(outfileHandler)
-                MsgBox("Sending data failed!", 16, "COM-Port Error")
+                MsgBox("Sending data failed!", MsgBoxStyle.Critical, "COM-Port Error")
                 running = 0
                 Exit Sub
             End If
